@@ -45,7 +45,7 @@ Namespace My
             '-------------------------------------------------------------------
             'parte seconda: eseguire il form principale
             Try
-                Me.MainForm = My.Forms.MainForm
+                Me.MainForm = My.Forms.FtpSettingsForm
             Catch exForm As Exception
                 'Se non trova il framework giusto mostro il problema
                 MsgBox("Errore fatale nell'esecuzione del programma config_fe_pdv: " & vbCrLf & a & vbCrLf & "Eccezione:" & exForm.Message)

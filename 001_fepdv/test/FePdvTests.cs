@@ -1,0 +1,79 @@
+using System;
+using System.Diagnostics;
+using System.IO;
+using System.Threading;
+using Xunit;
+
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+namespace fe_pdv.Tests
+{
+    // I lavori di fe_pdv, eseguiti dal suo Main come li avvia l'utente
+    public class FePdvTests : IDisposable
+    {
+        private readonly CartellaFattElett cartella = new CartellaFattElett();
+        private const string Dir = CartellaFattElett.Cartella;
+
+        public void Dispose()
+        {
+            cartella.Dispose();
+        }
+
+        [Fact]
+        public void AvvioAutomatico_EsegueLoScriptEScriveElab()
+        {
+            string config = cartella.Configurazione("auto", "S");
+            File.WriteAllText(Dir + "auto/invio/fattura.xml", "<f/>");
+            File.WriteAllText(Dir + "auto/server/out/esito.xml", "<e/>");
+
+            using (Process processo = CartellaFattElett.AvviaFePdv())
+            {
+                for (int attesa = 0; attesa < 300 && !File.Exists(Dir + "elab_" + config); attesa++)
+                    Thread.Sleep(100);
+                Thread.Sleep(500);
+                processo.Kill();
+            }
+
+            Assert.True(File.Exists(Dir + "auto/server/in/fattura.xml"));
+            Assert.True(File.Exists(Dir + "auto/ricezione/esito.xml"));
+            string log = File.ReadAllText(Dir + "dirLog/config_auto.log");
+            Assert.Contains("Versione .NET Compatibile trovata: 4.8", log);
+            Assert.Contains("Inviato: fattura.xml", log);
+            Assert.Contains("Ricevuto: esito.xml", log);
+            Assert.True(DateTime.Now - DateTime.Parse(File.ReadAllText(Dir + "elab_" + config)) < TimeSpan.FromMinutes(1));
+        }
+
+        [Fact]
+        public void AvvioManuale_EsegueSoloQuandoETempo()
+        {
+            string config = cartella.Configurazione("manuale", "N");
+            File.WriteAllText(Dir + "elab_" + config, DateTime.Now.AddHours(-2) + Environment.NewLine);
+            File.WriteAllText(Dir + "manuale/invio/prima.xml", "<f/>");
+
+            string uscita = CartellaFattElett.EseguiFePdv();
+            Assert.Contains("Elaborazione: " + config, uscita);
+            Assert.Contains("Premi un tasto per continuare", uscita);
+            Assert.True(File.Exists(Dir + "manuale/server/in/prima.xml"));
+
+            File.WriteAllText(Dir + "manuale/invio/seconda.xml", "<f/>");
+            uscita = CartellaFattElett.EseguiFePdv();
+            Assert.Contains("Questa configurazione non può essere ancora elebaorata: " + config, uscita);
+            Assert.Matches("Tempo rimanente: 4[45] Minuti", uscita);
+            Assert.True(File.Exists(Dir + "manuale/invio/seconda.xml"));
+        }
+
+        [Fact]
+        public void VersioneObsoleta_ScriveFatalErrorENonElabora()
+        {
+            string config = cartella.Configurazione("vecchia", "N", "0.9");
+            File.WriteAllText(Dir + "vecchia/invio/fattura.xml", "<f/>");
+
+            string uscita = CartellaFattElett.EseguiFePdv();
+
+            Assert.Contains("ERRORE, versione del file di configurazione obsoleta: " + config, uscita);
+            string fatal = File.ReadAllText(Dir + "dirLog/FATAL_ERROR_log_file_" + DateTime.Now.ToString("yyyy-MM") + ".txt");
+            Assert.Contains("ERRORE, versione del file di configurazione obsoleta: " + config, fatal);
+            Assert.True(File.Exists(Dir + "vecchia/invio/fattura.xml"));
+        }
+    }
+}

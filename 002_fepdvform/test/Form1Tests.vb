@@ -1,0 +1,138 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+' I lavori di fe_pdv_form, dal Form1 che il suo Sub Main crea; le finestre le chiude il test (Finestre).
+Public Class Form1Tests
+
+    Private Const Config As String = CartellaFattElett.Cartella & "config_modulo.php"
+    Private Const LogModulo As String = CartellaFattElett.DirLog & "config_modulo.log"
+
+    Private Shared Sub Imposta(modulo As Form1, campo As String, valore As Object)
+        GetType(Form1).GetField(campo, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(modulo, valore)
+    End Sub
+
+    ' Form1 senza tipo di avvio: mostra il messaggio ed esce dal costruttore lasciando il modulo pronto
+    Private Shared Function ModuloSenzaTipoDiAvvio(avvioAuto As String) As Form1
+        Dim modulo As Form1
+        Using New Finestre(Sub(f) f.DialogResult = DialogResult.OK)
+            modulo = New Form1()
+        End Using
+        Imposta(modulo, "avvioAuto", avvioAuto)
+        Imposta(modulo, "sleepTime", 0)
+        Return modulo
+    End Function
+
+    <Fact>
+    Sub AvvioManuale_ElencaGliErroriERispondeAiPulsanti()
+        Using New CartellaFattElett("Versione: 1.0", "Avvio automatico: false")
+            File.WriteAllLines(Config, {"<?php", "$avvioauto = 'N';", "$sleeptime = '2700000';", "$versione = '1.0';"})
+            File.WriteAllLines(LogModulo, {"d  -  avvio", "d  -  ERRORE primo", "d  -  errore secondo"})
+            File.Copy(GetType(fe_pdv.Motore).Assembly.Location, CartellaFattElett.Cartella & "fe_pdv.exe")
+            Dim liste As New List(Of String())
+            Dim ultimo As String = ""
+            Using finestre As New Finestre(
+                Sub(f)
+                    liste.Add(Finestre.Lista(f))
+                    File.AppendAllLines(LogModulo, {"d  -  ERRORE terzo"})
+                    Finestre.Clicca(f, "buttoRefresh")
+                End Sub,
+                Sub(f)
+                    liste.Add(Finestre.Lista(f))
+                    ultimo = f.Controls("errorLabel").Text
+                    Finestre.Clicca(f, "buttonStart")
+                End Sub,
+                Sub(f) Finestre.Clicca(f, "buttonCloseApp"))
+                Form1.Main()
+                Assert.True(finestre.Eseguite)
+            End Using
+
+            Assert.Equal(5, liste(0).Length)
+            Assert.Matches("^### File log:.*config_modulo\.log ###$", liste(0)(1))
+            Assert.Equal({"", liste(0)(1), "", "d  -  ERRORE primo", "d  -  errore secondo"}, liste(0))
+            ' Il nuovo passaggio sta sopra a quelli gia' elencati
+            Assert.Equal(liste(0), liste(1).Skip(liste(1).Length - 5))
+            Assert.Contains("d  -  ERRORE terzo", liste(1).Take(liste(1).Length - 5))
+            Assert.Equal("d  -  ERRORE terzo", ultimo)
+            ' "Avvia invia / ricevi" ha avviato C:\fatt_elett\fe_pdv.exe, che elabora la configurazione
+            Dim elab As String = CartellaFattElett.Cartella & "elab_config_modulo.php"
+            For attesa As Integer = 1 To 300
+                If File.Exists(elab) Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.True(File.Exists(elab))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub AvvioAutomatico_SiApreSoloConNuoviErroriEDisabilitaLeNotifiche()
+        Using New CartellaFattElett("Versione: 1.0")
+            Dim modulo As Form1 = ModuloSenzaTipoDiAvvio("True")
+            File.WriteAllLines(LogModulo, {"d  -  tutto bene"})
+            Dim aperte As Integer = 0
+            Using New Finestre(Sub(f) aperte += 1)
+                modulo.getPathLog()
+                modulo.infiniteSearchError()
+            End Using
+            Assert.Equal(0, aperte)
+
+            File.AppendAllLines(LogModulo, {"d  -  ERRORE di invio"})
+            Using finestre As New Finestre(Sub(f) Finestre.Clicca(f, "button1"))
+                modulo.getPathLog()
+                modulo.infiniteSearchError()
+                Assert.True(finestre.Eseguite)
+            End Using
+
+            File.AppendAllLines(LogModulo, {"d  -  ERRORE di ricezione"})
+            Dim domanda As String = ""
+            Using finestre As New Finestre(
+                Sub(f) CType(f.Controls("checkBoxHideForm"), CheckBox).Checked = True,
+                Sub(f)
+                    domanda = Finestre.Testo(f)
+                    f.DialogResult = DialogResult.Yes
+                End Sub)
+                modulo.getPathLog()
+                modulo.infiniteSearchError()
+                Assert.True(finestre.Eseguite)
+            End Using
+
+            Assert.Equal("Confermi di disabilitare le notifiche in futuro?", domanda)
+            Assert.Contains("false", File.ReadAllLines(CartellaFattElett.DirLog & "configLog/file_config_form_" & Environment.UserName & ".txt"))
+            Assert.False(CBool(modulo.getShowForm()))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub SenzaTipoDiAvvio_Messaggio()
+        Using New CartellaFattElett("Versione: 1.0")
+            Dim messaggio As String = ""
+            Using New Finestre(
+                Sub(f)
+                    messaggio = Finestre.Testo(f)
+                    f.DialogResult = DialogResult.OK
+                End Sub)
+                Form1.Main()
+            End Using
+            Assert.Equal("Tipo di avvio NON trovato, per risolvere il problema reinstallare l'applicazione.", messaggio)
+        End Using
+    End Sub
+
+    <Fact>
+    Sub Ricerca_SoloRigheErroreConIntestazioneUnaVoltaPerLog()
+        Using New CartellaFattElett("Versione: 1.0")
+            Dim modulo As Form1 = ModuloSenzaTipoDiAvvio("False")
+            File.WriteAllLines(CartellaFattElett.DirLog & "config_a.log", {"d  -  avvio", "d  -  Errore minuscolo", "d  -  ok", "d  -  ERRORE maiuscolo"})
+            File.WriteAllLines(CartellaFattElett.DirLog & "config_b.log", {"d  -  tutto bene", "d  -  ERRATO ma non errore: e' un errore"})
+            File.WriteAllLines(CartellaFattElett.DirLog & "config_c.log", {"d  -  nessun problema"})
+
+            modulo.getPathLog()
+            modulo.infiniteSearchError()
+
+            Dim lista As String() = Finestre.Lista(modulo)
+            Assert.Equal(2, lista.Count(Function(riga) riga.StartsWith("### File log:")))
+            Dim a As Integer = Array.FindIndex(lista, Function(riga) riga.EndsWith("config_a.log ###"))
+            Assert.Equal({"", lista(a), "", "d  -  Errore minuscolo", "d  -  ERRORE maiuscolo"}, lista.Skip(a - 1).Take(5))
+            Dim b As Integer = Array.FindIndex(lista, Function(riga) riga.EndsWith("config_b.log ###"))
+            Assert.Equal({"", lista(b), "", "d  -  ERRATO ma non errore: e' un errore"}, lista.Skip(b - 1).Take(4))
+        End Using
+    End Sub
+
+End Class

@@ -36,9 +36,9 @@ namespace fe_pdv.Tests
         }
 
         // Avvia fe_pdv.exe come lo avvia l'utente; stdin rediretto: "Premi un tasto" non attende
-        public static Process AvviaFePdv()
+        public static Process AvviaFePdv(string mono = "mono")
         {
-            var startInfo = new ProcessStartInfo("mono", "\"" + typeof(Motore).Assembly.Location + "\"")
+            var startInfo = new ProcessStartInfo(mono, "\"" + typeof(Motore).Assembly.Location + "\"")
             {
                 UseShellExecute = false,
                 RedirectStandardInput = true,

@@ -63,6 +63,33 @@ namespace fe_pdv.Tests
         }
 
         [Fact]
+        public void SecondaIstanza_NonElaboraEAvvisa()
+        {
+            string config = cartella.Configurazione("doppia", "S");
+            File.WriteAllText(Dir + "elab_" + config, DateTime.Now + Environment.NewLine);
+            // Come avvia.sh: una copia di mono con il nome fe_pdv, perche' GetProcessesByName trovi l'altra istanza
+            string mono = Dir + "doppia/fe_pdv";
+            File.Copy("/proc/self/exe", mono);
+
+            Process prima = CartellaFattElett.AvviaFePdv(mono), seconda = null;
+            try
+            {
+                Assert.Equal("Start program: fe_pdv", prima.StandardOutput.ReadLine());
+                seconda = CartellaFattElett.AvviaFePdv(mono);
+                // La seconda resta sul messaggio "gia' in esecuzione" senza scrivere nulla in console
+                Assert.False(seconda.WaitForExit(3000));
+                seconda.Kill();
+                Assert.Equal("", seconda.StandardOutput.ReadToEnd());
+            }
+            finally
+            {
+                foreach (Process processo in new[] { prima, seconda })
+                    if (processo != null && !processo.HasExited)
+                        processo.Kill();
+            }
+        }
+
+        [Fact]
         public void VersioneObsoleta_ScriveFatalErrorENonElabora()
         {
             string config = cartella.Configurazione("vecchia", "N", "0.9");

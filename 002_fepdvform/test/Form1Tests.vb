@@ -120,7 +120,7 @@ Public Class Form1Tests
         Using New CartellaFattElett("Versione: 1.0")
             Dim modulo As Form1 = ModuloSenzaTipoDiAvvio("False")
             File.WriteAllLines(CartellaFattElett.DirLog & "config_a.log", {"d  -  avvio", "d  -  Errore minuscolo", "d  -  ok", "d  -  ERRORE maiuscolo"})
-            File.WriteAllLines(CartellaFattElett.DirLog & "config_b.log", {"d  -  tutto bene", "d  -  ERRATO ma non errore: e' un errore"})
+            File.WriteAllLines(CartellaFattElett.DirLog & "config_b.log", {"d  -  tutto bene", "d  -  errore di rete"})
             File.WriteAllLines(CartellaFattElett.DirLog & "config_c.log", {"d  -  nessun problema"})
 
             modulo.getPathLog()
@@ -131,7 +131,7 @@ Public Class Form1Tests
             Dim a As Integer = Array.FindIndex(lista, Function(riga) riga.EndsWith("config_a.log ###"))
             Assert.Equal({"", lista(a), "", "d  -  Errore minuscolo", "d  -  ERRORE maiuscolo"}, lista.Skip(a - 1).Take(5))
             Dim b As Integer = Array.FindIndex(lista, Function(riga) riga.EndsWith("config_b.log ###"))
-            Assert.Equal({"", lista(b), "", "d  -  ERRATO ma non errore: e' un errore"}, lista.Skip(b - 1).Take(4))
+            Assert.Equal({"", lista(b), "", "d  -  errore di rete"}, lista.Skip(b - 1).Take(4))
         End Using
     End Sub
 

@@ -6,7 +6,7 @@ using System.Linq;
 
 namespace fe_pdv.Tests
 {
-    // C:\fatt_elett\ dei programmi e' /fatt_elett/ (stubs/cdrive.c): i test vi creano i propri file e li tolgono alla fine
+    // C:\fatt_elett\ dei programmi e' /fatt_elett/ (stubs/cdrive.c): i test vi creano i propri file e li tolgono alla fine; ogni classe di test ne deriva
     public class CartellaFattElett : IDisposable
     {
         public const string Cartella = "/fatt_elett/";

@@ -9,73 +9,65 @@ using Xunit;
 namespace fe_pdv.Tests
 {
     // I lavori di fe_pdv, eseguiti dal suo Main come li avvia l'utente
-    public class FePdvTests : IDisposable
+    public class FePdvTests : CartellaFattElett
     {
-        private readonly CartellaFattElett cartella = new CartellaFattElett();
-        private const string Dir = CartellaFattElett.Cartella;
-
-        public void Dispose()
-        {
-            cartella.Dispose();
-        }
-
         [Fact]
         public void AvvioAutomatico_EsegueLoScriptEScriveElab()
         {
-            string config = cartella.Configurazione("auto", "S");
-            File.WriteAllText(Dir + "auto/invio/fattura.xml", "<f/>");
-            File.WriteAllText(Dir + "auto/server/out/esito.xml", "<e/>");
+            string config = Configurazione("auto", "S");
+            File.WriteAllText(Cartella + "auto/invio/fattura.xml", "<f/>");
+            File.WriteAllText(Cartella + "auto/server/out/esito.xml", "<e/>");
 
-            using (Process processo = CartellaFattElett.AvviaFePdv())
+            using (Process processo = AvviaFePdv())
             {
-                for (int attesa = 0; attesa < 300 && !File.Exists(Dir + "elab_" + config); attesa++)
+                for (int attesa = 0; attesa < 300 && !File.Exists(Cartella + "elab_" + config); attesa++)
                     Thread.Sleep(100);
                 Thread.Sleep(500);
                 processo.Kill();
             }
 
-            Assert.True(File.Exists(Dir + "auto/server/in/fattura.xml"));
-            Assert.True(File.Exists(Dir + "auto/ricezione/esito.xml"));
-            string log = File.ReadAllText(Dir + "dirLog/config_auto.log");
+            Assert.True(File.Exists(Cartella + "auto/server/in/fattura.xml"));
+            Assert.True(File.Exists(Cartella + "auto/ricezione/esito.xml"));
+            string log = File.ReadAllText(Cartella + "dirLog/config_auto.log");
             Assert.Contains("Versione .NET Compatibile trovata: 4.8", log);
             Assert.Contains("Inviato: fattura.xml", log);
             Assert.Contains("Ricevuto: esito.xml", log);
-            Assert.True(DateTime.Now - DateTime.Parse(File.ReadAllText(Dir + "elab_" + config)) < TimeSpan.FromMinutes(1));
+            Assert.True(DateTime.Now - DateTime.Parse(File.ReadAllText(Cartella + "elab_" + config)) < TimeSpan.FromMinutes(1));
         }
 
         [Fact]
         public void AvvioManuale_EsegueSoloQuandoETempo()
         {
-            string config = cartella.Configurazione("manuale", "N");
-            File.WriteAllText(Dir + "elab_" + config, DateTime.Now.AddHours(-2) + Environment.NewLine);
-            File.WriteAllText(Dir + "manuale/invio/prima.xml", "<f/>");
+            string config = Configurazione("manuale", "N");
+            File.WriteAllText(Cartella + "elab_" + config, DateTime.Now.AddHours(-2) + Environment.NewLine);
+            File.WriteAllText(Cartella + "manuale/invio/prima.xml", "<f/>");
 
-            string uscita = CartellaFattElett.EseguiFePdv();
+            string uscita = EseguiFePdv();
             Assert.Contains("Elaborazione: " + config, uscita);
             Assert.Contains("Premi un tasto per continuare", uscita);
-            Assert.True(File.Exists(Dir + "manuale/server/in/prima.xml"));
+            Assert.True(File.Exists(Cartella + "manuale/server/in/prima.xml"));
 
-            File.WriteAllText(Dir + "manuale/invio/seconda.xml", "<f/>");
-            uscita = CartellaFattElett.EseguiFePdv();
+            File.WriteAllText(Cartella + "manuale/invio/seconda.xml", "<f/>");
+            uscita = EseguiFePdv();
             Assert.Contains("Questa configurazione non può essere ancora elebaorata: " + config, uscita);
             Assert.Matches("Tempo rimanente: 4[45] Minuti", uscita);
-            Assert.True(File.Exists(Dir + "manuale/invio/seconda.xml"));
+            Assert.True(File.Exists(Cartella + "manuale/invio/seconda.xml"));
         }
 
         [Fact]
         public void SecondaIstanza_NonElaboraEAvvisa()
         {
-            string config = cartella.Configurazione("doppia", "S");
-            File.WriteAllText(Dir + "elab_" + config, DateTime.Now + Environment.NewLine);
+            string config = Configurazione("doppia", "S");
+            File.WriteAllText(Cartella + "elab_" + config, DateTime.Now + Environment.NewLine);
             // Come avvia.sh: una copia di mono con il nome fe_pdv, perche' GetProcessesByName trovi l'altra istanza
-            string mono = Dir + "doppia/fe_pdv";
+            string mono = Cartella + "doppia/fe_pdv";
             File.Copy("/proc/self/exe", mono);
 
-            Process prima = CartellaFattElett.AvviaFePdv(mono), seconda = null;
+            Process prima = AvviaFePdv(mono), seconda = null;
             try
             {
                 Assert.Equal("Start program: fe_pdv", prima.StandardOutput.ReadLine());
-                seconda = CartellaFattElett.AvviaFePdv(mono);
+                seconda = AvviaFePdv(mono);
                 // La seconda resta sul messaggio "gia' in esecuzione" senza scrivere nulla in console
                 Assert.False(seconda.WaitForExit(3000));
                 seconda.Kill();
@@ -92,15 +84,15 @@ namespace fe_pdv.Tests
         [Fact]
         public void VersioneObsoleta_ScriveFatalErrorENonElabora()
         {
-            string config = cartella.Configurazione("vecchia", "N", "0.9");
-            File.WriteAllText(Dir + "vecchia/invio/fattura.xml", "<f/>");
+            string config = Configurazione("vecchia", "N", "0.9");
+            File.WriteAllText(Cartella + "vecchia/invio/fattura.xml", "<f/>");
 
-            string uscita = CartellaFattElett.EseguiFePdv();
+            string uscita = EseguiFePdv();
 
             Assert.Contains("ERRORE, versione del file di configurazione obsoleta: " + config, uscita);
-            string fatal = File.ReadAllText(Dir + "dirLog/FATAL_ERROR_log_file_" + DateTime.Now.ToString("yyyy-MM") + ".txt");
+            string fatal = File.ReadAllText(Cartella + "dirLog/FATAL_ERROR_log_file_" + DateTime.Now.ToString("yyyy-MM") + ".txt");
             Assert.Contains("ERRORE, versione del file di configurazione obsoleta: " + config, fatal);
-            Assert.True(File.Exists(Dir + "vecchia/invio/fattura.xml"));
+            Assert.True(File.Exists(Cartella + "vecchia/invio/fattura.xml"));
         }
     }
 }

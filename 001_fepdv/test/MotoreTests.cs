@@ -3,20 +3,12 @@ using Xunit;
 
 namespace fe_pdv.Tests
 {
-    public class MotoreTests : System.IDisposable
+    public class MotoreTests : CartellaFattElett
     {
-        private readonly CartellaFattElett cartella = new CartellaFattElett();
-        private const string Dir = CartellaFattElett.Cartella;
-
-        public void Dispose()
-        {
-            cartella.Dispose();
-        }
-
         [Fact]
         public void GetSettingItem_RegoleDiLettura()
         {
-            string file = Dir + "config_regole.php";
+            string file = Cartella + "config_regole.php";
             File.WriteAllLines(file, new[] {
                 "$spazi   =    'uno';", "$doppi = \"due\";", "$misti = \"a 'b' c\";", "$ripetuta = 'prima';",
                 "$ripetuta = 'ultima';", "$vuota = '';", "$senza = tre;", "  $rientrata = 'no';" });
@@ -30,7 +22,7 @@ namespace fe_pdv.Tests
             Assert.Equal("", motore.GetSettingItem(file, "$senza"));
             Assert.Equal("", motore.GetSettingItem(file, "$rientrata"));
             Assert.Equal("", motore.GetSettingItem(file, "$mancante"));
-            Assert.Equal("", motore.GetSettingItem(Dir + "config_inesistente.php", "$spazi"));
+            Assert.Equal("", motore.GetSettingItem(Cartella + "config_inesistente.php", "$spazi"));
         }
 
         [Theory]
@@ -39,16 +31,16 @@ namespace fe_pdv.Tests
         [InlineData("false", "invio", "ERRORE, lo script invia_ricevi.php e' terminato con codice 1")]
         public void SubMotore_ErroriNelLogDellaConfigurazione(string execPath, string cartellaCreata, string errore)
         {
-            string config = cartella.Configurazione("errori", "N", "1.0", execPath);
+            string config = Configurazione("errori", "N", "1.0", execPath);
             if (cartellaCreata == null)
-                Directory.Delete(Dir + "errori/invio");
+                Directory.Delete(Cartella + "errori/invio");
             string mainDirFolder = @"C:\fatt_elett\";
             bool primoAvvio = false;
             string dotNetMessage = "";
 
             new Motore().SubMotore(ref config, ref mainDirFolder, ref primoAvvio, ref dotNetMessage);
 
-            string[] righe = File.ReadAllLines(Dir + "dirLog/config_errori.log");
+            string[] righe = File.ReadAllLines(Cartella + "dirLog/config_errori.log");
             Assert.Contains(righe, riga => riga.Contains("  -  " + errore));
         }
     }

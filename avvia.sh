@@ -15,9 +15,12 @@ done
 cp --remove-destination "$qui/stubs/fe_pdv.exe.config" "$qui/stubs/invia_ricevi.php" /fatt_elett/
 [ -e /fatt_elett/info_applicazione.txt ] || cp "$qui/info_applicazione.txt" /fatt_elett/
 . "$qui/stubs/ambiente.sh"
-# Mono da' ai processi altrui il nome del proprio eseguibile: una copia di mono con il nome del
-# programma fa si' che Process.GetProcessesByName lo trovi, come su Windows (seconda istanza di fe_pdv).
+# Mono da' ai processi altrui il nome del proprio eseguibile: una copia di mono per programma, con il suo
+# nome, fa si' che Process.GetProcessesByName lo trovi, come su Windows (seconda istanza di fe_pdv). Le copie
+# servono tutte: un .exe avviato da un altro programma parte con la sua (execve in stubs/cdrive.c).
 mkdir -p /fatt_elett/mono
 mono=$(readlink -f "$(command -v mono)")
-cmp -s "$mono" "/fatt_elett/mono/$1" || cp --remove-destination "$mono" "/fatt_elett/mono/$1"
+for programma in fe_pdv fe_pdv_form config_fe_pdv; do
+    cmp -s "$mono" "/fatt_elett/mono/$programma" || cp --remove-destination "$mono" "/fatt_elett/mono/$programma"
+done
 exec "/fatt_elett/mono/$1" "/fatt_elett/$1.exe"

@@ -4,6 +4,7 @@
  * toglie tutto fino a "C:" compreso e trasforma "\" in "/", quindi
  * "/qualsiasi/cwd/C:\fatt_elett\x" diventa "/fatt_elett/x".
  * Esporta anche GetConsoleWindow e ShowWindow (kernel32/user32) per hideConsole.
+ * In execve avvia un .exe con la copia di mono che ne porta il nome (vedi execve qui sotto).
  */
 #define _GNU_SOURCE
 #include <dlfcn.h>
@@ -92,6 +93,36 @@ int utimensat(int d, const char *p, const struct timespec t[2], int f)
 { REALE(int, utimensat, int, const char *, const struct timespec *, int); return reale(d, mappa(p, buf), t, f); }
 int statx(int d, const char *p, int f, unsigned int m, struct statx *s)
 { REALE(int, statx, int, const char *, int, unsigned int, struct statx *); return reale(d, mappa(p, buf), f, m, s); }
+
+/* Su Windows il .exe che un programma avvia e' un processo con il nome del .exe; Mono invece lo avvia
+ * con il proprio eseguibile. Se accanto a quell'eseguibile c'e' una copia di mono con il nome del .exe
+ * (avvia.sh le crea in /fatt_elett/mono/), avvia quella: Process.GetProcessesByName trova il programma. */
+int execve(const char *p, char *const argv[], char *const envp[])
+{
+    REALE(int, execve, const char *, char *const *, char *const *);
+    const char *exe = argv[0] != NULL ? argv[1] : NULL, *fine = strrchr(p, '/');
+    size_t n = exe != NULL ? strlen(exe) : 0;
+    if (fine != NULL && n > 4 && strcmp(exe + n - 4, ".exe") == 0) {
+        const char *nome = exe + n - 4;
+        while (nome > exe && nome[-1] != '/' && nome[-1] != '\\')
+            nome--;
+        snprintf(buf, PATH_MAX, "%.*s/%.*s", (int)(fine - p), p, (int)(exe + n - 4 - nome), nome);
+        if (access(buf, X_OK) == 0) {
+            /* Mono prende il nome di un processo da argv[0] e, per se stesso, dal percorso del .exe,
+             * che deve essere quello di Linux */
+            size_t c = 0;
+            char buf2[PATH_MAX];
+            while (argv[c] != NULL)
+                c++;
+            char *copia[c + 1];
+            memcpy(copia, argv, (c + 1) * sizeof *argv);
+            copia[0] = buf;
+            copia[1] = (char *)mappa(exe, buf2);
+            return reale(buf, copia, envp);
+        }
+    }
+    return reale(p, argv, envp);
+}
 
 /* La finestra della console: c'e' quando l'uscita e' un terminale; ShowWindow ne tiene lo stato. */
 static int visibile = 1;

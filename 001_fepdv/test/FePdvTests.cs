@@ -15,12 +15,15 @@ namespace fe_pdv.Tests
         public void AvvioAutomatico_EsegueLoScriptEScriveElab()
         {
             string config = Configurazione("auto", "S");
+            // Ultima elaborazione di due ore fa: senza il file elab_ conterebbero i minuti da mezzanotte
+            string elab = Cartella + "elab_" + config, prima = DateTime.Now.AddHours(-2) + Environment.NewLine;
+            File.WriteAllText(elab, prima);
             File.WriteAllText(Cartella + "auto/invio/fattura.xml", "<f/>");
             File.WriteAllText(Cartella + "auto/server/out/esito.xml", "<e/>");
 
             using (Process processo = AvviaFePdv())
             {
-                for (int attesa = 0; attesa < 300 && !File.Exists(Cartella + "elab_" + config); attesa++)
+                for (int attesa = 0; attesa < 300 && File.ReadAllText(elab) == prima; attesa++)
                     Thread.Sleep(100);
                 Thread.Sleep(500);
                 processo.Kill();
@@ -32,7 +35,7 @@ namespace fe_pdv.Tests
             Assert.Contains("Versione .NET Compatibile trovata: 4.8", log);
             Assert.Contains("Inviato: fattura.xml", log);
             Assert.Contains("Ricevuto: esito.xml", log);
-            Assert.True(DateTime.Now - DateTime.Parse(File.ReadAllText(Cartella + "elab_" + config)) < TimeSpan.FromMinutes(1));
+            Assert.True(DateTime.Now - DateTime.Parse(File.ReadAllText(elab)) < TimeSpan.FromMinutes(1));
         }
 
         [Fact]

@@ -3,7 +3,6 @@
 ' I lavori di fe_pdv_form, dal Form1 che il suo Sub Main crea; le finestre le chiude il test (Finestre).
 Public Class Form1Tests
 
-    Private Const Config As String = CartellaFattElett.Cartella & "config_modulo.php"
     Private Const LogModulo As String = CartellaFattElett.DirLog & "config_modulo.log"
 
     Private Shared Sub Imposta(modulo As Form1, campo As String, valore As Object)
@@ -24,11 +23,18 @@ Public Class Form1Tests
     <Fact>
     Sub AvvioManuale_ElencaGliErroriERispondeAiPulsanti()
         Using New CartellaFattElett("Versione: 1.0", "Avvio automatico: false")
-            File.WriteAllLines(Config, {"<?php", "$avvioauto = 'N';", "$sleeptime = '2700000';", "$versione = '1.0';"})
+            For Each nome As String In {"modulo", "altro"}
+                File.WriteAllLines(CartellaFattElett.Cartella & "config_" & nome & ".php", {"<?php", "$avvioauto = 'N';", "$sleeptime = '2700000';", "$versione = '1.0';"})
+            Next
             File.WriteAllLines(LogModulo, {"d  -  avvio", "d  -  ERRORE primo", "d  -  errore secondo"})
+            File.WriteAllLines(CartellaFattElett.DirLog & "config_altro.log", {"d  -  ERRORE altro"})
+            ' Ultima elaborazione di due ore fa: senza il file elab_ conterebbero i minuti da mezzanotte
+            Dim elab As String = CartellaFattElett.Cartella & "elab_config_modulo.php"
+            Dim prima As String = DateTime.Now.AddHours(-2) & vbCrLf
+            File.WriteAllText(elab, prima)
             File.Copy(GetType(fe_pdv.Motore).Assembly.Location, CartellaFattElett.Cartella & "fe_pdv.exe")
             Dim liste As New List(Of String())
-            Dim ultimo As String = ""
+            Dim conteggio As String = ""
             Using finestre As New Finestre(
                 Sub(f)
                     liste.Add(Finestre.Lista(f))
@@ -37,7 +43,7 @@ Public Class Form1Tests
                 End Sub,
                 Sub(f)
                     liste.Add(Finestre.Lista(f))
-                    ultimo = f.Controls("errorLabel").Text
+                    conteggio = File.ReadAllLines(CartellaFattElett.DirLog & "configLog/config_modulo-" & Environment.UserName & ".txt")(0)
                     Finestre.Clicca(f, "buttonStart")
                 End Sub,
                 Sub(f) Finestre.Clicca(f, "buttonCloseApp"))
@@ -45,20 +51,19 @@ Public Class Form1Tests
                 Assert.True(finestre.Eseguite)
             End Using
 
-            Assert.Equal(5, liste(0).Length)
-            Assert.Matches("^### File log:.*config_modulo\.log ###$", liste(0)(1))
-            Assert.Equal({"", liste(0)(1), "", "d  -  ERRORE primo", "d  -  errore secondo"}, liste(0))
-            ' Il nuovo passaggio sta sopra a quelli gia' elencati
-            Assert.Equal(liste(0), liste(1).Skip(liste(1).Length - 5))
-            Assert.Contains("d  -  ERRORE terzo", liste(1).Take(liste(1).Length - 5))
-            Assert.Equal("d  -  ERRORE terzo", ultimo)
+            ' Le due configurazioni leggono i log nello stesso passaggio: ogni errore e' elencato una volta sola
+            Dim modulo As String() = {"", "### File log:C:\fatt_elett\dirLog\config_modulo.log ###", "", "d  -  ERRORE primo", "d  -  errore secondo"}
+            Dim altro As String() = {"", "### File log:C:\fatt_elett\dirLog\config_altro.log ###", "", "d  -  ERRORE altro"}
+            Assert.Contains(String.Join("|", liste(0)), {String.Join("|", modulo.Concat(altro)), String.Join("|", altro.Concat(modulo))})
+            ' "Visualizza dettaglio errori" aggiunge sopra a quelli gia' elencati solo la riga nuova
+            Assert.Equal(modulo.Take(3).Concat({"d  -  ERRORE terzo"}).Concat(liste(0)), liste(1))
+            Assert.Equal("4", conteggio)
             ' "Avvia invia / ricevi" ha avviato C:\fatt_elett\fe_pdv.exe, che elabora la configurazione
-            Dim elab As String = CartellaFattElett.Cartella & "elab_config_modulo.php"
             For attesa As Integer = 1 To 300
-                If File.Exists(elab) Then Exit For
+                If File.ReadAllText(elab) <> prima Then Exit For
                 Threading.Thread.Sleep(100)
             Next
-            Assert.True(File.Exists(elab))
+            Assert.NotEqual(prima, File.ReadAllText(elab))
         End Using
     End Sub
 
@@ -82,9 +87,13 @@ Public Class Form1Tests
             End Using
 
             File.AppendAllLines(LogModulo, {"d  -  ERRORE di ricezione"})
+            Dim lista As String() = {}
             Dim domanda As String = ""
             Using finestre As New Finestre(
-                Sub(f) CType(f.Controls("checkBoxHideForm"), CheckBox).Checked = True,
+                Sub(f)
+                    lista = Finestre.Lista(f)
+                    CType(f.Controls("checkBoxHideForm"), CheckBox).Checked = True
+                End Sub,
                 Sub(f)
                     domanda = Finestre.Testo(f)
                     f.DialogResult = DialogResult.Yes
@@ -94,6 +103,9 @@ Public Class Form1Tests
                 Assert.True(finestre.Eseguite)
             End Using
 
+            ' Il passaggio aggiunge solo la riga nuova, sopra a quella del passaggio precedente
+            Dim intestazione As String = "### File log:C:\fatt_elett\dirLog\config_modulo.log ###"
+            Assert.Equal({"", intestazione, "", "d  -  ERRORE di ricezione", "", intestazione, "", "d  -  ERRORE di invio"}, lista)
             Assert.Equal("Confermi di disabilitare le notifiche in futuro?", domanda)
             Assert.Contains("false", File.ReadAllLines(CartellaFattElett.DirLog & "configLog/file_config_form_" & Environment.UserName & ".txt"))
             Assert.False(CBool(modulo.getShowForm()))

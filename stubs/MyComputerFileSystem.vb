@@ -9,9 +9,8 @@ Namespace My
     End Class
 
     Friend Class FileSystemWindows
-        Public Function GetFiles(cartella As String) As ObjectModel.ReadOnlyCollection(Of String)
-            Return New ObjectModel.ReadOnlyCollection(Of String)(
-                New IO.DirectoryInfo(cartella).GetFiles().Select(Function(f) cartella.TrimEnd("\"c) & "\" & f.Name).ToList())
+        Public Function GetFiles(cartella As String) As String()
+            Return New IO.DirectoryInfo(cartella).GetFiles().Select(Function(f) cartella.TrimEnd("\"c) & "\" & f.Name).ToArray()
         End Function
     End Class
 

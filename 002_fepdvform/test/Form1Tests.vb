@@ -4,6 +4,7 @@
 Public Class Form1Tests
 
     Private Const LogModulo As String = CartellaFattElett.DirLog & "config_modulo.log"
+    Private Const IntestazioneModulo As String = "### File log:C:\fatt_elett\dirLog\config_modulo.log ###"
 
     Private Shared Sub Imposta(modulo As Form1, campo As String, valore As Object)
         GetType(Form1).GetField(campo, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(modulo, valore)
@@ -52,7 +53,7 @@ Public Class Form1Tests
             End Using
 
             ' Le due configurazioni leggono i log nello stesso passaggio: ogni errore e' elencato una volta sola
-            Dim modulo As String() = {"", "### File log:C:\fatt_elett\dirLog\config_modulo.log ###", "", "d  -  ERRORE primo", "d  -  errore secondo"}
+            Dim modulo As String() = {"", IntestazioneModulo, "", "d  -  ERRORE primo", "d  -  errore secondo"}
             Dim altro As String() = {"", "### File log:C:\fatt_elett\dirLog\config_altro.log ###", "", "d  -  ERRORE altro"}
             Assert.Contains(String.Join("|", liste(0)), {String.Join("|", modulo.Concat(altro)), String.Join("|", altro.Concat(modulo))})
             ' "Visualizza dettaglio errori" aggiunge sopra a quelli gia' elencati solo la riga nuova
@@ -104,8 +105,7 @@ Public Class Form1Tests
             End Using
 
             ' Il passaggio aggiunge solo la riga nuova, sopra a quella del passaggio precedente
-            Dim intestazione As String = "### File log:C:\fatt_elett\dirLog\config_modulo.log ###"
-            Assert.Equal({"", intestazione, "", "d  -  ERRORE di ricezione", "", intestazione, "", "d  -  ERRORE di invio"}, lista)
+            Assert.Equal({"", IntestazioneModulo, "", "d  -  ERRORE di ricezione", "", IntestazioneModulo, "", "d  -  ERRORE di invio"}, lista)
             Assert.Equal("Confermi di disabilitare le notifiche in futuro?", domanda)
             Assert.Contains("false", File.ReadAllLines(CartellaFattElett.DirLog & "configLog/file_config_form_" & Environment.UserName & ".txt"))
             Assert.False(CBool(modulo.getShowForm()))

@@ -330,12 +330,14 @@ namespace fe_pdv
             {
                 if (System.IO.File.Exists(File))
                 {
-                    FileStream fs = new FileStream(File, FileMode.Open, FileAccess.Read, FileShare.ReadWrite);
-                    var fileS = new StreamReader(fs);
-                    ultimaEsecuzione = Conversions.ToDate(fileS.ReadLine());
-                    fs.Close();
-                    fileS.Close();
-                    return;
+                    using (FileStream fs = new FileStream(File, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+                    using (var fileS = new StreamReader(fs))
+                    {
+                        ultimaEsecuzione = Conversions.ToDate(fileS.ReadLine());
+                        fs.Close();
+                        fileS.Close();
+                        return;
+                    }
                 }
             }
             catch (Exception ex)
@@ -355,7 +357,8 @@ namespace fe_pdv
                 if (System.IO.File.Exists(File))
                 {
                     List<string> file_read = new List<string>(System.IO.File.ReadAllLines(File));
-                    file_read.RemoveAt(file_read.Count - 1);
+                    if (file_read.Count > 0)
+                        file_read.RemoveAt(file_read.Count - 1);
                     System.IO.File.WriteAllLines(File, file_read.ToArray());
                 }
 

@@ -117,14 +117,19 @@ Public Class Form1
 						infiniteSearchError()
 					End If
 				Next
+				' Senza file di configurazione aziendale l'avvio automatico attende il tempo minimo
+				' prima del ciclo successivo, invece di ripeterlo subito
+				If CBool(avvioAuto) And sleepTime = 0 Then
+					Thread.Sleep(2700000)
+				End If
 				If Not CBool(avvioAuto) And start Then
 					start = False
 					labelRefresh.Text = infoResult
 					Me.CenterToScreen()
-					' This blocks until a button closes the dialog; the loop then repeats or stops
-					' on chiudiTutto.
+					' This blocks until the dialog closes; the loop repeats only when a button set
+					' start again, and closing the window without a button stops it like chiudiTutto.
 					Me.ShowDialog()
-					If chiudiTutto Then
+					If chiudiTutto Or Not start Then
 						Me.Close()
 						Exit Sub
 					End If
@@ -147,6 +152,8 @@ Public Class Form1
 		Dim allLinesLog As Integer
 		Dim numberCicle As integer = 0
 		Dim checkEndCicle As Boolean = false
+		Dim fileLog As FileStream = Nothing
+		Dim file_reader As StreamReader = Nothing
 				
 		Try
 			' CreateDirectory also returns an existing directory, so configLogDir always exists
@@ -164,11 +171,16 @@ Public Class Form1
 				readLastLinesFile(pathLog, numberCicle)
 				' The line count is taken before the stream is opened, so lines appended in
 				' between are left for the next pass, which starts after this count.
-				allLinesLog = File.ReadAllLines(pathLog).Length
-				' FileShare.ReadWrite lets the log be read while fe_pdv.exe may still have it open
-				' for writing.
-				Dim fileLog As FileStream = New FileStream(pathLog,FileMode.Open, FileAccess.Read,FileShare.ReadWrite) 
-				Dim file_reader As StreamReader = New StreamReader(fileLog) 
+				' FileShare.ReadWrite lets the log be counted and read while fe_pdv.exe may still
+				' have it open for writing.
+				allLinesLog = 0
+				Using contaRighe As New StreamReader(New FileStream(pathLog, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+					Do While contaRighe.ReadLine() IsNot Nothing
+						allLinesLog = allLinesLog + 1
+					Loop
+				End Using
+				fileLog = New FileStream(pathLog,FileMode.Open, FileAccess.Read,FileShare.ReadWrite) 
+				file_reader = New StreamReader(fileLog) 
 				Dim checkFirstLoop = True
                 Dim insertIndicator As Integer = 0
 				Thread.Sleep(100)
@@ -224,9 +236,14 @@ Public Class Form1
 			MsgBox("ERRORE FATALE NELLA LETTURA DEI FILE LOG, QUESTO PROCESSO VERRA' CHIUSO. " & ex.Message & vbCrLf & "Error line: " & GetLineNumber(ex), MsgBoxStyle.Critical)
             Me.Close()
             Exit Function
+		Finally
+			' Anche dopo un errore il log letto viene chiuso e il ciclo successivo riparte da liste vuote
+			If file_reader IsNot Nothing Then file_reader.Close()
+			varListLog.Clear()
+			lastLineRead.Clear()
+			pathErrorLogFile.Clear()
+			allErrorLog.Clear()
 		End Try
-		varListLog.Clear()
-		lastLineRead.Clear()
 	
 	End Function
 	

@@ -69,6 +69,23 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Sub AvvioManuale_LaCasellaDiChiusuraChiudeIlProgramma()
+        Using New CartellaFattElett("Versione: 1.0", "Avvio automatico: false")
+            ' Close() manda al modulo lo stesso WM_CLOSE della casella di chiusura. Il programma gira in un
+            ' thread a parte: se dopo la chiusura ripetesse il ciclo senza fine, il test lo vede dall'attesa scaduta
+            Dim programma As New Threading.Thread(
+                Sub()
+                    Using New Finestre(Sub(f) f.Close())
+                        Form1.Main()
+                    End Using
+                End Sub) With {.IsBackground = True}
+            programma.SetApartmentState(Threading.ApartmentState.STA)
+            programma.Start()
+            Assert.True(programma.Join(60000))
+        End Using
+    End Sub
+
+    <Fact>
     Sub AvvioAutomatico_SiApreSoloConNuoviErroriEDisabilitaLeNotifiche()
         Using New CartellaFattElett("Versione: 1.0")
             Dim modulo As Form1 = ModuloSenzaTipoDiAvvio("True")
@@ -109,6 +126,37 @@ Public Class Form1Tests
             Assert.Equal("Confermi di disabilitare le notifiche in futuro?", domanda)
             Assert.Contains("false", File.ReadAllLines(CartellaFattElett.DirLog & "configLog/file_config_form_" & Environment.UserName & ".txt"))
             Assert.False(CBool(modulo.getShowForm()))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub Ricerca_DopoUnLogBloccatoOgniConteggioVaAlSuoLog()
+        Using New CartellaFattElett("Versione: 1.0")
+            Dim modulo As Form1 = ModuloSenzaTipoDiAvvio("True")
+            File.WriteAllLines(CartellaFattElett.DirLog & "config_a.log", {"d  -  avvio"})
+            File.WriteAllLines(CartellaFattElett.DirLog & "config_b.log", {"d  -  avvio", "d  -  fine"})
+            ' Il secondo log nell'ordine di lettura, bloccato da un altro programma, ferma il ciclo con il messaggio
+            Dim logs As String() = Directory.GetFiles(CartellaFattElett.DirLog)
+            Dim messaggio As String = ""
+            Using New FileStream(logs(1), FileMode.Open, FileAccess.Read, FileShare.None)
+                Using New Finestre(
+                    Sub(f)
+                        messaggio = Finestre.Testo(f)
+                        f.DialogResult = DialogResult.OK
+                    End Sub)
+                    modulo.getPathLog()
+                    modulo.infiniteSearchError()
+                End Using
+            End Using
+            Assert.StartsWith("ERRORE FATALE NELLA LETTURA DEI FILE LOG", messaggio)
+
+            ' Il ciclo successivo scrive nel file per utente di ogni log le righe di quel log
+            modulo.getPathLog()
+            modulo.infiniteSearchError()
+            For Each log As String In logs
+                Dim conteggio As String = CartellaFattElett.DirLog & "configLog/" & Path.GetFileNameWithoutExtension(log) & "-" & Environment.UserName & ".txt"
+                Assert.Equal(CStr(File.ReadAllLines(log).Length), File.ReadAllLines(conteggio)(0))
+            Next
         End Using
     End Sub
 

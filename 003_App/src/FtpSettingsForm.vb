@@ -68,10 +68,11 @@ Partial Public Class FtpSettingsForm
                 Exit For
             End If
         Next
-        If fingerprintTypeCombo.Items(SettingsReader.GetInt32(7092)).ToString = StringResolver.Resolve(6890) Then
+        If fingerprintTypeCombo.Text = StringResolver.Resolve(6890) Then
             deleteErrorLog()
         End If
         Dim keyLine As String
+        Dim configFile As StreamWriter = Nothing
         ' Nothing is written to disk unless every check above left this flag set.
         If _isSaveFailed Then
             Try
@@ -101,9 +102,9 @@ Partial Public Class FtpSettingsForm
                     configFilename = ConcatThree.Concat(_folderPath, keyLine, StringResolver.Resolve(6147))
                 End If
 
-                ' StreamWriter(path) creates the file or overwrites it. The writer is closed only
-                ' at the end of this Try body.
-                Dim configFile As StreamWriter = New StreamWriter(configFilename)
+                ' StreamWriter(path) creates the file or overwrites it. The writer is closed at the
+                ' end of this Try body, or in the Catch when a later line throws.
+                configFile = New StreamWriter(configFilename)
                 configFile.WriteLine(StringResolver.Resolve(9020))
                 configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9031), _filterBox.Text, StringResolver.Resolve(9080)))
                 configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9085), execPath.Text, StringResolver.Resolve(9080)))
@@ -328,11 +329,12 @@ Partial Public Class FtpSettingsForm
                     End If
                 End If
                 _deleteAfterTransfer = SettingsReader.GetInt32(7584) <> 0
-                If (If(isNewConfig, 1, 0) = SettingsReader.GetInt32(7588)) And comboBoxAziende.FindString(keyLine) Then
+                If (If(isNewConfig, 1, 0) = SettingsReader.GetInt32(7588)) And comboBoxAziende.FindString(keyLine) = -1 Then
                     Dim index As Integer = comboBoxAziende.Items.Add(keyLine)
                     comboBoxAziende.Text = keyLine
                 End If
             Catch ex As Exception
+                If configFile IsNot Nothing Then configFile.Close()
                 Dim num2 As Integer = _logList.Items.Add(Decryptor.Concat(StringResolver.Resolve(11410), ex.Message))
                 Dim index1 As Integer = _logList.Items.Add(StringResolver.Resolve(11519))
                 _preserveTimestamps = SettingsReader.GetInt32(7600) <> 0

@@ -49,6 +49,8 @@ Namespace My
             Catch exForm As Exception
                 'Se non trova il framework giusto mostro il problema
                 MsgBox("Errore fatale nell'esecuzione del programma config_fe_pdv: " & vbCrLf & a & vbCrLf & "Eccezione:" & exForm.Message)
+                'Senza form principale il programma termina qui
+                Environment.Exit(1)
             End Try
         End Sub
         

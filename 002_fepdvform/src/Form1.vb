@@ -227,7 +227,6 @@ Public Class Form1
 				writeErrorLog()
 			End If
 			checkEndCicle = False
-			pathErrorLogFile.Clear()
 			' The wait runs on the form's own thread, so the window does not respond during it.
 			If avvioAuto Then
 				Thread.Sleep(sleepTime)

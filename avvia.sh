@@ -9,7 +9,7 @@ case "$1" in
     *) echo "uso: $0 fe_pdv | fe_pdv_form | config_fe_pdv" >&2; exit 2 ;;
 esac
 mkdir -p /fatt_elett
-for parte in 001_fepdv 002_fepdvform 003_App; do
+for parte in fe_pdv fe_pdv_form App; do
     cp --remove-destination "$qui/$parte"/src/bin/Debug/net48/*.exe "$qui/$parte"/src/bin/Debug/net48/*.pdb /fatt_elett/
 done
 cp --remove-destination "$qui/stubs/fe_pdv.exe.config" "$qui/stubs/invia_ricevi.php" /fatt_elett/

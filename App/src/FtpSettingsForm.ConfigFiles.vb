@@ -31,7 +31,7 @@ Partial Public Class FtpSettingsForm
         Dim files() As String = Directory.GetFiles(_folderPath)
         ' Loop bounds come from settings lookups and are used as zero-based indexes into files, so
         ' any value past the file count throws before the delete.
-        For i As Integer = SettingsReader.GetValue(7612) To CInt(ArrayCounter.Count(files)) - 1 Step SettingsReader.GetValue(7624)
+        For i As Integer = SettingsReader.GetValue(7612) To files.Length - 1 Step SettingsReader.GetValue(7624)
             Dim fileName = files(i)
             If fileName.ToLower().Contains(StringResolver.GetString(11724)) Then
                 ' VB's "=" binds tighter than "And", so this reads as filterHit And (nameHit =
@@ -118,7 +118,7 @@ Partial Public Class FtpSettingsForm
                 End With
             Next
         Catch ex As Exception
-            _logList.Items.Add(Decryptor.Concat(StringResolver.GetString(11817), ex.Message))
+            _logList.Items.Add(String.Concat(StringResolver.GetString(11817), ex.Message))
         End Try
         Return _lastExtension
     End Function
@@ -142,11 +142,11 @@ Partial Public Class FtpSettingsForm
                             lineIndex = lineIndex + SettingsReader.GetValue(7836)
                         End With
                     Next
-                    Dim newval As String = ConcatFour.Concat(StringResolver.GetString(12002), _filterBox.Text, StringResolver.GetString(12041), value)
+                    Dim newval As String = String.Concat(StringResolver.GetString(12002), _filterBox.Text, StringResolver.GetString(12041), value)
                     ' The file is read a second time here, so the line position assumes the file
                     ' did not change between the two reads.
                     Dim lines As String() = File.ReadAllLines(_filePath)
-                    If lineIndex < CInt(ArrayCounter.Count(lines)) Then
+                    If lineIndex < lines.Length Then
                         lines(lineIndex) = newval
                         File.WriteAllLines(_filePath, lines)
                     Else
@@ -162,7 +162,7 @@ Partial Public Class FtpSettingsForm
                 End If
             End If
         Catch ex As Exception
-            _logList.Items.Add(Decryptor.Concat(StringResolver.GetString(12292), ex.Message))
+            _logList.Items.Add(String.Concat(StringResolver.GetString(12292), ex.Message))
             _isSaveFailed = CBool(SettingsReader.GetValue(7844))
         End Try
     End Sub

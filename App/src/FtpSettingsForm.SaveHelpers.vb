@@ -30,10 +30,10 @@ Partial Public Class FtpSettingsForm
         _ignoredNames.Clear()
         _pendingUploads.Clear()
         For i As Integer = SettingsReader.GetInt32(7172) To _retryCount
-            _labelNamesA.Add(Decryptor.Concat(StringResolver.Resolve(8200), CStr(i)))
-            _remoteFiles.Add(Decryptor.Concat(StringResolver.Resolve(8212), CStr(i)))
-            _ignoredNames.Add(Decryptor.Concat(StringResolver.Resolve(8224), CStr(i)))
-            _pendingUploads.Add(Decryptor.Concat(StringResolver.Resolve(8231), CStr(i)))
+            _labelNamesA.Add(String.Concat(StringResolver.Resolve(8200), CStr(i)))
+            _remoteFiles.Add(String.Concat(StringResolver.Resolve(8212), CStr(i)))
+            _ignoredNames.Add(String.Concat(StringResolver.Resolve(8224), CStr(i)))
+            _pendingUploads.Add(String.Concat(StringResolver.Resolve(8231), CStr(i)))
         Next
     End Sub
 

@@ -60,9 +60,9 @@ Partial Public Class FtpSettingsForm
         For Each fileInFolder In Directory.GetFiles(_folderPath)
             If fileInFolder.Contains(StringResolver.Resolve(6147)) And _
                If(fileInFolder.Contains(StringResolver.Resolve(8901)), 1, 0) = SettingsReader.GetInt32(7076) And _
-               fileInFolder.ToLower.Contains(ConcatFour.Concat(StringResolver.Resolve(6197), ConfigName.Text.ToLower, StringResolver.Resolve(8926), configType.Text.ToLower)) And _
+               fileInFolder.ToLower.Contains(String.Concat(StringResolver.Resolve(6197), ConfigName.Text.ToLower, StringResolver.Resolve(8926), configType.Text.ToLower)) And _
                If(comboBoxAziende.Text.ToLower.Contains(configType.Text.ToLower) And _
-                  comboBoxAziende.Text.ToLower.Contains(ConcatThree.Concat(ConfigName.Text.ToLower, StringResolver.Resolve(8926), configType.Text.ToLower)), 1, 0) = SettingsReader.GetInt32(7080) Then
+                  comboBoxAziende.Text.ToLower.Contains(String.Concat(ConfigName.Text.ToLower, StringResolver.Resolve(8926), configType.Text.ToLower)), 1, 0) = SettingsReader.GetInt32(7080) Then
                 _logList.Items.Add(StringResolver.Resolve(8929))
                 _isSaveFailed = SettingsReader.GetInt32(7084) <> 0
                 Exit For
@@ -88,40 +88,40 @@ Partial Public Class FtpSettingsForm
                 ' current ConfigName and type.
                 previousPath = configFilename
                 configTypeLower = LCase(configType.Text)
-                keyLine = ConcatFour.Concat(StringResolver.Resolve(6197), ConfigName.Text, StringResolver.Resolve(8926), configTypeLower)
+                keyLine = String.Concat(StringResolver.Resolve(6197), ConfigName.Text, StringResolver.Resolve(8926), configTypeLower)
                 ' When the form was editing a file under a different path, that file is copied to
                 ' the new path and the target path becomes current.
-                If configFilename <> ConcatThree.Concat(_folderPath, keyLine, StringResolver.Resolve(6147)) And configFilename <> "" Then
-                    FileCopy(configFilename, ConcatThree.Concat(_folderPath, keyLine, StringResolver.Resolve(6147)))
-                    configFilename = ConcatThree.Concat(_folderPath, keyLine, StringResolver.Resolve(6147))
+                If configFilename <> String.Concat(_folderPath, keyLine, StringResolver.Resolve(6147)) And configFilename <> "" Then
+                    FileCopy(configFilename, String.Concat(_folderPath, keyLine, StringResolver.Resolve(6147)))
+                    configFilename = String.Concat(_folderPath, keyLine, StringResolver.Resolve(6147))
                     isNewConfig = SettingsReader.GetInt32(7124) <> 0
-                ElseIf configFilename Is EmptyValues.Value Then
-                    configFilename = ConcatThree.Concat(_folderPath, keyLine, StringResolver.Resolve(6147))
+                ElseIf configFilename Is String.Empty Then
+                    configFilename = String.Concat(_folderPath, keyLine, StringResolver.Resolve(6147))
                     isNewConfig = SettingsReader.GetInt32(7128) <> 0
                 Else
-                    configFilename = ConcatThree.Concat(_folderPath, keyLine, StringResolver.Resolve(6147))
+                    configFilename = String.Concat(_folderPath, keyLine, StringResolver.Resolve(6147))
                 End If
 
                 ' StreamWriter(path) creates the file or overwrites it. The writer is closed at the
                 ' end of this Try body, or in the Catch when a later line throws.
                 configFile = New StreamWriter(configFilename)
                 configFile.WriteLine(StringResolver.Resolve(9020))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9031), _filterBox.Text, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9085), execPath.Text, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9134), scriptsName.Text, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9183), userNameFileProperties.Text, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9232), passwordFileProperties.Text, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9281), excName.Text, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9330), serviceId.Text, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9379), IpString2.Text, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9428), sqlUsername.Text, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9477), sqlDatabase.Text, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9526), sqlPassword.Text, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9575), sqlInstance.Text, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9624), ConfigName.Text, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9673), storeCode.Text, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9722), terminalCode.Text, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(9771), companyCode.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(9031), _filterBox.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(9085), execPath.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(9134), scriptsName.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(9183), userNameFileProperties.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(9232), passwordFileProperties.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(9281), excName.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(9330), serviceId.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(9379), IpString2.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(9428), sqlUsername.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(9477), sqlDatabase.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(9526), sqlPassword.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(9575), sqlInstance.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(9624), ConfigName.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(9673), storeCode.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(9722), terminalCode.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(9771), companyCode.Text, StringResolver.Resolve(9080)))
                 If removeimport.Checked Then
                     configFile.WriteLine(StringResolver.Resolve(9820))
                 Else
@@ -146,7 +146,7 @@ Partial Public Class FtpSettingsForm
                     configFile.WriteLine(StringResolver.Resolve(10205))
                 End If
 
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(10260), sharedFolder.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(10260), sharedFolder.Text, StringResolver.Resolve(9080)))
                 If enableFtps.Checked Then
                     configFile.WriteLine(StringResolver.Resolve(10305))
                 Else
@@ -157,11 +157,11 @@ Partial Public Class FtpSettingsForm
                 ' the current culture. The decimal separator in the file therefore follows the
                 ' machine's locale. If the text is not numeric, the conversion throws and the
                 ' outer Catch handles it.
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(10415), CStr(CDbl(timeout.Text) * SettingsReader.GetDouble(7132)), StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(10464), CStr(CDbl(waitTime.Text) * SettingsReader.GetDouble(7140)), StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(10513), SplitUploadFiles.Text, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(10562), Combo_retryReportSubIndex.Text, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(10611), Combo_retryExecScript.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(10415), CStr(CDbl(timeout.Text) * SettingsReader.GetDouble(7132)), StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(10464), CStr(CDbl(waitTime.Text) * SettingsReader.GetDouble(7140)), StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(10513), SplitUploadFiles.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(10562), Combo_retryReportSubIndex.Text, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(10611), Combo_retryExecScript.Text, StringResolver.Resolve(9080)))
 
                 Dim key As String
                 ' File.ReadLines reads lazily. Exit For stops at the first line that exactly
@@ -191,24 +191,24 @@ Partial Public Class FtpSettingsForm
                     If Me.Controls(_labelNamesA(i - SettingsReader.GetInt32(7176))).Text <> "" Or Me.Controls(_remoteFiles(i - SettingsReader.GetInt32(7188))).Text <> "" Then
                         Dim writer6 As StreamWriter = configFile
                         ' Each slot line is built as an array of parts and joined into one line.
-                        Dim line7 As String() = LineBuffer.Create(SettingsReader.GetInt32(7200))
+                        Dim line7 As String() = New String(SettingsReader.GetInt32(7200) - 1) {}
                         line7(SettingsReader.GetInt32(7204)) = StringResolver.Resolve(8238)
                         line7(SettingsReader.GetInt32(7208)) = CStr(i)
                         line7(SettingsReader.GetInt32(7212)) = StringResolver.Resolve(10770)
                         line7(SettingsReader.GetInt32(7216)) = Me.Controls(_labelNamesA(i - SettingsReader.GetInt32(7220))).Text
                         line7(SettingsReader.GetInt32(7224)) = StringResolver.Resolve(9080)
-                        writer6.WriteLine(LineJoiner.Concat(line7))
+                        writer6.WriteLine(String.Concat(line7))
                         ' The remote-file line is written only for one particular configuration
                         ' type.
                         If configType.Text.ToLower = StringResolver.Resolve(10799) Then
                             Dim writer7 As StreamWriter = configFile
-                            Dim line8 As String() = LineBuffer.Create(SettingsReader.GetInt32(7236))
+                            Dim line8 As String() = New String(SettingsReader.GetInt32(7236) - 1) {}
                             line8(SettingsReader.GetInt32(7240)) = StringResolver.Resolve(8257)
                             line8(SettingsReader.GetInt32(7244)) = CStr(i)
                             line8(SettingsReader.GetInt32(7248)) = StringResolver.Resolve(10804)
                             line8(SettingsReader.GetInt32(7252)) = Me.Controls(_remoteFiles(i - SettingsReader.GetInt32(7256))).Text
                             line8(SettingsReader.GetInt32(7260)) = StringResolver.Resolve(9080)
-                            writer7.WriteLine(LineJoiner.Concat(line8))
+                            writer7.WriteLine(String.Concat(line8))
                         End If
                         ' Records the highest slot that had content, because the loop runs upward.
                         ' It stays 0 if no slot had content.
@@ -216,23 +216,23 @@ Partial Public Class FtpSettingsForm
                     End If
                     If Me.Controls(_ignoredNames(i - SettingsReader.GetInt32(7264))).Text <> "" Or Me.Controls(_ignoredNames(i - SettingsReader.GetInt32(7276))).Text <> "" Then
                         Dim writer8 As StreamWriter = configFile
-                        Dim line9 As String() = LineBuffer.Create(SettingsReader.GetInt32(7288))
+                        Dim line9 As String() = New String(SettingsReader.GetInt32(7288) - 1) {}
                         line9(SettingsReader.GetInt32(7292)) = StringResolver.Resolve(8274)
                         line9(SettingsReader.GetInt32(7296)) = CStr(i)
                         line9(SettingsReader.GetInt32(7300)) = StringResolver.Resolve(10835)
                         line9(SettingsReader.GetInt32(7304)) = Me.Controls(_ignoredNames(i - SettingsReader.GetInt32(7308))).Text
                         line9(SettingsReader.GetInt32(7312)) = StringResolver.Resolve(9080)
-                        writer8.WriteLine(LineJoiner.Concat(line9))
+                        writer8.WriteLine(String.Concat(line9))
                     End If
                     If Me.Controls(_pendingUploads(i - SettingsReader.GetInt32(7316))).Text <> "" Or Me.Controls(_pendingUploads(i - SettingsReader.GetInt32(7328))).Text <> "" Then
                         Dim writer9 As StreamWriter = configFile
-                        Dim line10 As String() = LineBuffer.Create(SettingsReader.GetInt32(7340))
+                        Dim line10 As String() = New String(SettingsReader.GetInt32(7340) - 1) {}
                         line10(SettingsReader.GetInt32(7344)) = StringResolver.Resolve(8301)
                         line10(SettingsReader.GetInt32(7348)) = CStr(i)
                         line10(SettingsReader.GetInt32(7352)) = StringResolver.Resolve(10856)
                         line10(SettingsReader.GetInt32(7356)) = Me.Controls(_pendingUploads(i - SettingsReader.GetInt32(7360))).Text
                         line10(SettingsReader.GetInt32(7364)) = StringResolver.Resolve(9080)
-                        writer9.WriteLine(LineJoiner.Concat(line10))
+                        writer9.WriteLine(String.Concat(line10))
                     End If
                 Next i
 
@@ -241,69 +241,69 @@ Partial Public Class FtpSettingsForm
                 Dim lastRow As Integer = _timeoutSeconds
                 Dim index4 As Integer = SettingsReader.GetInt32(7372)
                 Do While (index4 <= lastRow)
-                    _labelNamesC.Add(Decryptor.Concat(StringResolver.Resolve(10891), CStr(index4)))
-                    _errorLog.Add(Decryptor.Concat(StringResolver.Resolve(10908), CStr(index4)))
-                    _labelNamesD.Add(Decryptor.Concat(StringResolver.Resolve(10931), CStr(index4)))
-                    _transferHistory.Add(Decryptor.Concat(StringResolver.Resolve(10956), CStr(index4)))
+                    _labelNamesC.Add(String.Concat(StringResolver.Resolve(10891), CStr(index4)))
+                    _errorLog.Add(String.Concat(StringResolver.Resolve(10908), CStr(index4)))
+                    _labelNamesD.Add(String.Concat(StringResolver.Resolve(10931), CStr(index4)))
+                    _transferHistory.Add(String.Concat(StringResolver.Resolve(10956), CStr(index4)))
                     If Me.Controls(_labelNamesC(index4 - SettingsReader.GetInt32(7376))).Text <> "" Or Me.Controls(_errorLog(index4 - SettingsReader.GetInt32(7388))).Text <> "" Then
                         Dim writer10 As StreamWriter = configFile
-                        Dim line11 As String() = LineBuffer.Create(SettingsReader.GetInt32(7400))
+                        Dim line11 As String() = New String(SettingsReader.GetInt32(7400) - 1) {}
                         line11(SettingsReader.GetInt32(7404)) = StringResolver.Resolve(8314)
                         line11(SettingsReader.GetInt32(7408)) = CStr(index4)
                         line11(SettingsReader.GetInt32(7412)) = StringResolver.Resolve(10770)
                         line11(SettingsReader.GetInt32(7416)) = Me.Controls(_labelNamesC(index4 - SettingsReader.GetInt32(7420))).Text
                         line11(SettingsReader.GetInt32(7424)) = StringResolver.Resolve(9080)
-                        writer10.WriteLine(LineJoiner.Concat(line11))
+                        writer10.WriteLine(String.Concat(line11))
                         Dim writer11 As StreamWriter = configFile
-                        Dim line12 As String() = LineBuffer.Create(SettingsReader.GetInt32(7428))
+                        Dim line12 As String() = New String(SettingsReader.GetInt32(7428) - 1) {}
                         line12(SettingsReader.GetInt32(7432)) = StringResolver.Resolve(8333)
                         line12(SettingsReader.GetInt32(7436)) = CStr(index4)
                         line12(SettingsReader.GetInt32(7440)) = StringResolver.Resolve(10967)
                         line12(SettingsReader.GetInt32(7444)) = Me.Controls(_errorLog(index4 - SettingsReader.GetInt32(7448))).Text
                         line12(SettingsReader.GetInt32(7452)) = StringResolver.Resolve(9080)
-                        writer11.WriteLine(LineJoiner.Concat(line12))
+                        writer11.WriteLine(String.Concat(line12))
                         ' Like lastFingerIndex, this holds the last slot written and stays 0 when
                         ' none was written.
                         lastCommandIndex = index4
                     End If
                     If Me.Controls(_labelNamesD(index4 - SettingsReader.GetInt32(7456))).Text <> "" Or Me.Controls(_labelNamesD(index4 - SettingsReader.GetInt32(7468))).Text <> "" Then
                         Dim writer12 As StreamWriter = configFile
-                        Dim line13 As String() = LineBuffer.Create(SettingsReader.GetInt32(7480))
+                        Dim line13 As String() = New String(SettingsReader.GetInt32(7480) - 1) {}
                         line13(SettingsReader.GetInt32(7484)) = StringResolver.Resolve(8358)
                         line13(SettingsReader.GetInt32(7488)) = CStr(index4)
                         line13(SettingsReader.GetInt32(7492)) = StringResolver.Resolve(10835)
                         line13(SettingsReader.GetInt32(7496)) = Me.Controls(_labelNamesD(index4 - SettingsReader.GetInt32(7500))).Text
                         line13(SettingsReader.GetInt32(7504)) = StringResolver.Resolve(9080)
-                        writer12.WriteLine(LineJoiner.Concat(line13))
+                        writer12.WriteLine(String.Concat(line13))
                     End If
                     If Me.Controls(_transferHistory(index4 - SettingsReader.GetInt32(7508))).Text <> "" Or Me.Controls(_transferHistory(index4 - SettingsReader.GetInt32(7520))).Text <> "" Then
                         Dim writer13 As StreamWriter = configFile
-                        Dim line14 As String() = LineBuffer.Create(SettingsReader.GetInt32(7532))
+                        Dim line14 As String() = New String(SettingsReader.GetInt32(7532) - 1) {}
                         line14(SettingsReader.GetInt32(7536)) = StringResolver.Resolve(8385)
                         line14(SettingsReader.GetInt32(7540)) = CStr(index4)
                         line14(SettingsReader.GetInt32(7544)) = StringResolver.Resolve(10856)
                         line14(SettingsReader.GetInt32(7548)) = Me.Controls(_transferHistory(index4 - SettingsReader.GetInt32(7552))).Text
                         line14(SettingsReader.GetInt32(7556)) = StringResolver.Resolve(9080)
-                        writer13.WriteLine(LineJoiner.Concat(line14))
+                        writer13.WriteLine(String.Concat(line14))
                     End If
                     index4 = (index4 + SettingsReader.GetInt32(7560))
                 Loop
 
 
                 ' Both counts are written after all the slot lines.
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(10990), CStr(lastFingerIndex), StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(11039), CStr(lastCommandIndex), StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(10990), CStr(lastFingerIndex), StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(11039), CStr(lastCommandIndex), StringResolver.Resolve(9080)))
                 ' If reading the system value fails, only this entry is skipped. A message box is
                 ' shown and the rest of the file is still written.
                 Try
                     Dim infoReader As New SystemInfoReader
                     Dim systemValue As String = infoReader.ReadValue()
-                    configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(11088), systemValue, StringResolver.Resolve(9080)))
+                    configFile.WriteLine(String.Concat(StringResolver.Resolve(11088), systemValue, StringResolver.Resolve(9080)))
                 Catch ex As Exception
-                    Dim writeLogFile As MsgBoxResult = MsgBox(Decryptor.Concat(StringResolver.Resolve(6040), ex.Message), CType(SettingsReader.GetInt32(7564), MsgBoxStyle), DialogTitles.Value)
+                    Dim writeLogFile As MsgBoxResult = MsgBox(String.Concat(StringResolver.Resolve(6040), ex.Message), CType(SettingsReader.GetInt32(7564), MsgBoxStyle), DialogTitles.Value)
                 End Try
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(11137), _installationCode, StringResolver.Resolve(9080)))
-                configFile.WriteLine(ConcatThree.Concat(StringResolver.Resolve(11186), configType.Text.ToString.ToLower, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(11137), _installationCode, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(11186), configType.Text.ToString.ToLower, StringResolver.Resolve(9080)))
                 ' This runs while the file is still open, so it happens before the final flush.
                 If _sessionProfileName = StringResolver.Resolve(11229) Then
                     Dim logSent As Boolean = sendLog()
@@ -324,7 +324,7 @@ Partial Public Class FtpSettingsForm
                         Try
                             File.Delete(previousPath)
                         Catch deleteError As Exception
-                            Dim index3 As Integer = _logList.Items.Add(Decryptor.Concat(StringResolver.Resolve(11262), deleteError.Message))
+                            Dim index3 As Integer = _logList.Items.Add(String.Concat(StringResolver.Resolve(11262), deleteError.Message))
                         End Try
                     End If
                 End If
@@ -335,7 +335,7 @@ Partial Public Class FtpSettingsForm
                 End If
             Catch ex As Exception
                 If configFile IsNot Nothing Then configFile.Close()
-                Dim num2 As Integer = _logList.Items.Add(Decryptor.Concat(StringResolver.Resolve(11410), ex.Message))
+                Dim num2 As Integer = _logList.Items.Add(String.Concat(StringResolver.Resolve(11410), ex.Message))
                 Dim index1 As Integer = _logList.Items.Add(StringResolver.Resolve(11519))
                 _preserveTimestamps = SettingsReader.GetInt32(7600) <> 0
             End Try

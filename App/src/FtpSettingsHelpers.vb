@@ -33,46 +33,6 @@ Friend Module SettingsReader
 
 End Module
 
-Friend Module ConcatThree
-    Function Concat(ByVal a As String, ByVal b As String, ByVal c As String) As String
-        Return a & b & c
-    End Function
-End Module
-
-Friend Module ConcatFour
-    Function Concat(ByVal a As String, ByVal b As String, ByVal c As String, ByVal d As String) As String
-        Return a & b & c & d
-    End Function
-End Module
-
-Friend Module Decryptor
-    Function Concat(ByVal a As String, ByVal b As String) As String
-        Return a & b
-    End Function
-End Module
-
-Friend Module LineBuffer
-    Function Create(ByVal parti As Integer) As String()
-        Return New String(parti - 1) {}
-    End Function
-End Module
-
-Friend Module LineJoiner
-    Function Concat(ByVal parti As String()) As String
-        Return String.Concat(parti)
-    End Function
-End Module
-
-Friend Module ArrayCounter
-    Function Count(ByVal elementi As Array) As Integer
-        Return elementi.Length
-    End Function
-End Module
-
-Friend Module EmptyValues
-    ReadOnly Property Value As String = String.Empty
-End Module
-
 Friend Module DialogTitles
     ReadOnly Property Value As String
         Get

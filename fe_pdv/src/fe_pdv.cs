@@ -90,7 +90,7 @@ namespace fe_pdv
                                     writeFatalErrorLog("ERRORE, versione del file di configurazione obsoleta: " + file_config_azienda + "  E' necessario ri-salvare la configurazione (dal config_fe_pdv.exe) per allineare i dati, altrimenti non verrà elaborata");
                                     if ((avvioAuto ?? "") == "S")
                                         // configurazione vecchia riprova tra 5 m
-                                        Thread.Sleep(0300000);
+                                        Thread.Sleep(300000);
                                     else
                                     {
                                         notExit = true;
@@ -302,11 +302,11 @@ namespace fe_pdv
 
         public static void checkDotNetVersion()
         {
-            var chk_dothet = new VerDotNet();
+            var chk_dotnet = new VerDotNet();
             string isDotNetversion = "non trovata";
             try
             {
-                isDotNetversion = chk_dothet.getDotNetVersion45greater().ToString();
+                isDotNetversion = chk_dotnet.getDotNetVersion45greater().ToString();
                 dotNetMessage = "Versione .NET Compatibile trovata: " + isDotNetversion;
             }
             catch (Exception ex)
@@ -317,9 +317,7 @@ namespace fe_pdv
 
         public static string GetLineNumber(Exception ex)
         {
-            var trace = new StackTrace(true);
-            trace = new StackTrace(ex, true);
-            string x = "Line: " + trace.GetFrame(0).GetFileLineNumber().ToString();
+            var trace = new StackTrace(ex, true);
             return trace.GetFrame(0).GetFileLineNumber().ToString();
         }
 

@@ -190,8 +190,7 @@ Public Class Form1
 					' lines containing "ERRORE" in any case are collected. The saved count may be
 					' text read from the per-user file; the comparison converts it to a number.
 					If indexLineString IsNot Nothing And i > lastLineRead(numberCicle) Then
-						Dim banana As Object = indexLineString.ToUpper
-						If banana.Contains("ERRORE") Then
+						If indexLineString.ToUpper.Contains("ERRORE") Then
 							' The header (blank line, file name, blank line) is added once per
 							' log, only before its first new error.
 							If checkFirstLoop Then
@@ -253,13 +252,13 @@ Public Class Form1
 	''' log is scanned.
 	''' </summary>
 	Function readLastLinesFile(logFileName, numCiclo) As Object
-		Dim bananaApple As Boolean = false
+		Dim fileUtenteTrovato As Boolean = false
 		Dim lenFileName As Integer = Len(System.IO.Path.GetFileName(logFileName))
 		Dim ris As String = Microsoft.VisualBasic.Left(System.IO.Path.GetFileName(logFileName), lenFileName - 4)
 		logFileName = configLogDir & ris
 		For Each Str As String In My.Computer.FileSystem.GetFiles(configLogDir)
 			If Str = logFileName & "-" & Environment.UserName & ".txt" And Str <> "" Then
-				bananaApple = True
+				fileUtenteTrovato = True
 				Dim fileLog As FileStream = New FileStream(Str,FileMode.Open, FileAccess.Read,FileShare.ReadWrite) 
 				Dim file_reader As StreamReader = New StreamReader(fileLog) 
 				lastLineRead(numCiclo) = file_reader.ReadLine
@@ -268,7 +267,7 @@ Public Class Form1
 				exit for
 			End If
 		Next	
-    	if bananaApple = False Then
+    	if fileUtenteTrovato = False Then
 			lastLineRead(numCiclo) = 0
 		End If
 	End Function
@@ -439,9 +438,7 @@ Public Class Form1
     ''' are available.
     ''' </summary>
     Function GetLineNumber(ByVal ex As System.Exception) As Object
-		Dim st As StackTrace = New StackTrace(True)
-		st = New StackTrace(ex, True)
-		Dim ln As string = "Line: " & st.GetFrame(0).GetFileLineNumber().ToString()
+		Dim st As StackTrace = New StackTrace(ex, True)
 		Return st.GetFrame(0).GetFileLineNumber().ToString()
     End Function
    

@@ -36,10 +36,10 @@ Partial Public Class FtpSettingsForm
         ' written only if it is still True after all of them. The CDbl call in the ElseIf sits
         ' behind AndAlso IsNumeric, so text that is not a number never reaches the conversion.
         If If(IsNumeric(timeout.Text), 1, 0) = SettingsReader.GetInt32(7032) Then
-            Dim index As Integer = _logList.Items.Add(StringResolver.Resolve(8424))
+            _logList.Items.Add(StringResolver.Resolve(8424))
             _isSaveFailed = SettingsReader.GetInt32(7036) <> 0
         ElseIf IsNumeric(timeout.Text) AndAlso ((CDbl(timeout.Text) < SettingsReader.GetDouble(7040)) Or timeout.Text.Contains(StringResolver.Resolve(5966)) Or timeout.Text.Contains(StringResolver.Resolve(5963))) Then
-            Dim num2 As Integer = _logList.Items.Add(StringResolver.Resolve(8424))
+            _logList.Items.Add(StringResolver.Resolve(8424))
             _isSaveFailed = SettingsReader.GetInt32(7048) <> 0
         End If
 
@@ -48,7 +48,7 @@ Partial Public Class FtpSettingsForm
             _isSaveFailed = SettingsReader.GetInt32(7056) <> 0
         ElseIf IsNumeric(waitTime.Text) Then
             If (CDbl(waitTime.Text) < SettingsReader.GetDouble(7060)) Or waitTime.Text.Contains(StringResolver.Resolve(5966)) Or waitTime.Text.Contains(StringResolver.Resolve(5963)) Then
-                Dim num As Integer = _logList.Items.Add(StringResolver.Resolve(8774))
+                _logList.Items.Add(StringResolver.Resolve(8774))
                 _isSaveFailed = SettingsReader.GetInt32(7068) <> 0
             End If
         End If
@@ -189,7 +189,6 @@ Partial Public Class FtpSettingsForm
                     ' Me.Controls(name) returns Nothing when no control has that name. Reading
                     ' .Text on it then throws, and the outer Catch logs it.
                     If Me.Controls(_labelNamesA(i - SettingsReader.GetInt32(7176))).Text <> "" Or Me.Controls(_remoteFiles(i - SettingsReader.GetInt32(7188))).Text <> "" Then
-                        Dim writer6 As StreamWriter = configFile
                         ' Each slot line is built as an array of parts and joined into one line.
                         Dim line7 As String() = New String(SettingsReader.GetInt32(7200) - 1) {}
                         line7(SettingsReader.GetInt32(7204)) = StringResolver.Resolve(8238)
@@ -197,42 +196,39 @@ Partial Public Class FtpSettingsForm
                         line7(SettingsReader.GetInt32(7212)) = StringResolver.Resolve(10770)
                         line7(SettingsReader.GetInt32(7216)) = Me.Controls(_labelNamesA(i - SettingsReader.GetInt32(7220))).Text
                         line7(SettingsReader.GetInt32(7224)) = StringResolver.Resolve(9080)
-                        writer6.WriteLine(String.Concat(line7))
+                        configFile.WriteLine(String.Concat(line7))
                         ' The remote-file line is written only for one particular configuration
                         ' type.
                         If configType.Text.ToLower = StringResolver.Resolve(10799) Then
-                            Dim writer7 As StreamWriter = configFile
                             Dim line8 As String() = New String(SettingsReader.GetInt32(7236) - 1) {}
                             line8(SettingsReader.GetInt32(7240)) = StringResolver.Resolve(8257)
                             line8(SettingsReader.GetInt32(7244)) = CStr(i)
                             line8(SettingsReader.GetInt32(7248)) = StringResolver.Resolve(10804)
                             line8(SettingsReader.GetInt32(7252)) = Me.Controls(_remoteFiles(i - SettingsReader.GetInt32(7256))).Text
                             line8(SettingsReader.GetInt32(7260)) = StringResolver.Resolve(9080)
-                            writer7.WriteLine(String.Concat(line8))
+                            configFile.WriteLine(String.Concat(line8))
                         End If
                         ' Records the highest slot that had content, because the loop runs upward.
                         ' It stays 0 if no slot had content.
                         lastFingerIndex = i
                     End If
                     If Me.Controls(_ignoredNames(i - SettingsReader.GetInt32(7264))).Text <> "" Or Me.Controls(_ignoredNames(i - SettingsReader.GetInt32(7276))).Text <> "" Then
-                        Dim writer8 As StreamWriter = configFile
                         Dim line9 As String() = New String(SettingsReader.GetInt32(7288) - 1) {}
                         line9(SettingsReader.GetInt32(7292)) = StringResolver.Resolve(8274)
                         line9(SettingsReader.GetInt32(7296)) = CStr(i)
                         line9(SettingsReader.GetInt32(7300)) = StringResolver.Resolve(10835)
                         line9(SettingsReader.GetInt32(7304)) = Me.Controls(_ignoredNames(i - SettingsReader.GetInt32(7308))).Text
                         line9(SettingsReader.GetInt32(7312)) = StringResolver.Resolve(9080)
-                        writer8.WriteLine(String.Concat(line9))
+                        configFile.WriteLine(String.Concat(line9))
                     End If
                     If Me.Controls(_pendingUploads(i - SettingsReader.GetInt32(7316))).Text <> "" Or Me.Controls(_pendingUploads(i - SettingsReader.GetInt32(7328))).Text <> "" Then
-                        Dim writer9 As StreamWriter = configFile
                         Dim line10 As String() = New String(SettingsReader.GetInt32(7340) - 1) {}
                         line10(SettingsReader.GetInt32(7344)) = StringResolver.Resolve(8301)
                         line10(SettingsReader.GetInt32(7348)) = CStr(i)
                         line10(SettingsReader.GetInt32(7352)) = StringResolver.Resolve(10856)
                         line10(SettingsReader.GetInt32(7356)) = Me.Controls(_pendingUploads(i - SettingsReader.GetInt32(7360))).Text
                         line10(SettingsReader.GetInt32(7364)) = StringResolver.Resolve(9080)
-                        writer9.WriteLine(String.Concat(line10))
+                        configFile.WriteLine(String.Concat(line10))
                     End If
                 Next i
 
@@ -246,45 +242,41 @@ Partial Public Class FtpSettingsForm
                     _labelNamesD.Add(String.Concat(StringResolver.Resolve(10931), CStr(index4)))
                     _transferHistory.Add(String.Concat(StringResolver.Resolve(10956), CStr(index4)))
                     If Me.Controls(_labelNamesC(index4 - SettingsReader.GetInt32(7376))).Text <> "" Or Me.Controls(_errorLog(index4 - SettingsReader.GetInt32(7388))).Text <> "" Then
-                        Dim writer10 As StreamWriter = configFile
                         Dim line11 As String() = New String(SettingsReader.GetInt32(7400) - 1) {}
                         line11(SettingsReader.GetInt32(7404)) = StringResolver.Resolve(8314)
                         line11(SettingsReader.GetInt32(7408)) = CStr(index4)
                         line11(SettingsReader.GetInt32(7412)) = StringResolver.Resolve(10770)
                         line11(SettingsReader.GetInt32(7416)) = Me.Controls(_labelNamesC(index4 - SettingsReader.GetInt32(7420))).Text
                         line11(SettingsReader.GetInt32(7424)) = StringResolver.Resolve(9080)
-                        writer10.WriteLine(String.Concat(line11))
-                        Dim writer11 As StreamWriter = configFile
+                        configFile.WriteLine(String.Concat(line11))
                         Dim line12 As String() = New String(SettingsReader.GetInt32(7428) - 1) {}
                         line12(SettingsReader.GetInt32(7432)) = StringResolver.Resolve(8333)
                         line12(SettingsReader.GetInt32(7436)) = CStr(index4)
                         line12(SettingsReader.GetInt32(7440)) = StringResolver.Resolve(10967)
                         line12(SettingsReader.GetInt32(7444)) = Me.Controls(_errorLog(index4 - SettingsReader.GetInt32(7448))).Text
                         line12(SettingsReader.GetInt32(7452)) = StringResolver.Resolve(9080)
-                        writer11.WriteLine(String.Concat(line12))
+                        configFile.WriteLine(String.Concat(line12))
                         ' Like lastFingerIndex, this holds the last slot written and stays 0 when
                         ' none was written.
                         lastCommandIndex = index4
                     End If
                     If Me.Controls(_labelNamesD(index4 - SettingsReader.GetInt32(7456))).Text <> "" Or Me.Controls(_labelNamesD(index4 - SettingsReader.GetInt32(7468))).Text <> "" Then
-                        Dim writer12 As StreamWriter = configFile
                         Dim line13 As String() = New String(SettingsReader.GetInt32(7480) - 1) {}
                         line13(SettingsReader.GetInt32(7484)) = StringResolver.Resolve(8358)
                         line13(SettingsReader.GetInt32(7488)) = CStr(index4)
                         line13(SettingsReader.GetInt32(7492)) = StringResolver.Resolve(10835)
                         line13(SettingsReader.GetInt32(7496)) = Me.Controls(_labelNamesD(index4 - SettingsReader.GetInt32(7500))).Text
                         line13(SettingsReader.GetInt32(7504)) = StringResolver.Resolve(9080)
-                        writer12.WriteLine(String.Concat(line13))
+                        configFile.WriteLine(String.Concat(line13))
                     End If
                     If Me.Controls(_transferHistory(index4 - SettingsReader.GetInt32(7508))).Text <> "" Or Me.Controls(_transferHistory(index4 - SettingsReader.GetInt32(7520))).Text <> "" Then
-                        Dim writer13 As StreamWriter = configFile
                         Dim line14 As String() = New String(SettingsReader.GetInt32(7532) - 1) {}
                         line14(SettingsReader.GetInt32(7536)) = StringResolver.Resolve(8385)
                         line14(SettingsReader.GetInt32(7540)) = CStr(index4)
                         line14(SettingsReader.GetInt32(7544)) = StringResolver.Resolve(10856)
                         line14(SettingsReader.GetInt32(7548)) = Me.Controls(_transferHistory(index4 - SettingsReader.GetInt32(7552))).Text
                         line14(SettingsReader.GetInt32(7556)) = StringResolver.Resolve(9080)
-                        writer13.WriteLine(String.Concat(line14))
+                        configFile.WriteLine(String.Concat(line14))
                     End If
                     index4 = (index4 + SettingsReader.GetInt32(7560))
                 Loop
@@ -300,13 +292,13 @@ Partial Public Class FtpSettingsForm
                     Dim systemValue As String = infoReader.ReadValue()
                     configFile.WriteLine(String.Concat(StringResolver.Resolve(11088), systemValue, StringResolver.Resolve(9080)))
                 Catch ex As Exception
-                    Dim writeLogFile As MsgBoxResult = MsgBox(String.Concat(StringResolver.Resolve(6040), ex.Message), CType(SettingsReader.GetInt32(7564), MsgBoxStyle), DialogTitles.Value)
+                    MsgBox(String.Concat(StringResolver.Resolve(6040), ex.Message), CType(SettingsReader.GetInt32(7564), MsgBoxStyle), DialogTitles.Value)
                 End Try
                 configFile.WriteLine(String.Concat(StringResolver.Resolve(11137), _installationCode, StringResolver.Resolve(9080)))
-                configFile.WriteLine(String.Concat(StringResolver.Resolve(11186), configType.Text.ToString.ToLower, StringResolver.Resolve(9080)))
+                configFile.WriteLine(String.Concat(StringResolver.Resolve(11186), configType.Text.ToLower, StringResolver.Resolve(9080)))
                 ' This runs while the file is still open, so it happens before the final flush.
                 If _sessionProfileName = StringResolver.Resolve(11229) Then
-                    Dim logSent As Boolean = sendLog()
+                    sendLog()
                 Else
                     typeFalse()
                 End If
@@ -324,30 +316,30 @@ Partial Public Class FtpSettingsForm
                         Try
                             File.Delete(previousPath)
                         Catch deleteError As Exception
-                            Dim index3 As Integer = _logList.Items.Add(String.Concat(StringResolver.Resolve(11262), deleteError.Message))
+                            _logList.Items.Add(String.Concat(StringResolver.Resolve(11262), deleteError.Message))
                         End Try
                     End If
                 End If
                 _deleteAfterTransfer = SettingsReader.GetInt32(7584) <> 0
                 If (If(isNewConfig, 1, 0) = SettingsReader.GetInt32(7588)) And comboBoxAziende.FindString(keyLine) = -1 Then
-                    Dim index As Integer = comboBoxAziende.Items.Add(keyLine)
+                    comboBoxAziende.Items.Add(keyLine)
                     comboBoxAziende.Text = keyLine
                 End If
             Catch ex As Exception
                 If configFile IsNot Nothing Then configFile.Close()
-                Dim num2 As Integer = _logList.Items.Add(String.Concat(StringResolver.Resolve(11410), ex.Message))
-                Dim index1 As Integer = _logList.Items.Add(StringResolver.Resolve(11519))
+                _logList.Items.Add(String.Concat(StringResolver.Resolve(11410), ex.Message))
+                _logList.Items.Add(StringResolver.Resolve(11519))
                 _preserveTimestamps = SettingsReader.GetInt32(7600) <> 0
             End Try
             If If(_preserveTimestamps, 1, 0) = SettingsReader.GetInt32(7604) Then
-                Dim index As Integer = _logList.Items.Add("")
-                Dim index1 As Integer = _logList.Items.Add(StringResolver.Resolve(11634))
-                Dim num2 As Integer = _logList.Items.Add("")
+                _logList.Items.Add("")
+                _logList.Items.Add(StringResolver.Resolve(11634))
+                _logList.Items.Add("")
             End If
 
         Else
             ' This branch is reached when a check failed, and no file is created or changed.
-            Dim index As Integer = _logList.Items.Add("")
+            _logList.Items.Add("")
             _logList.Items.Add(StringResolver.Resolve(11687))
             _logList.Items.Add("")
         End If

@@ -18,7 +18,7 @@ Namespace My
         
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()>  _
         Protected Overrides Sub OnCreateMainForm()
-            Dim a As String = ""
+            Dim versioniDotNet As String = ""
         
                 '-------------------------------------------------------------------
             '--------parte prima di eseguire il form principale
@@ -36,7 +36,7 @@ Namespace My
                 arrayDotNetVersion.Add(" ")
                 arrayDotNetVersion.Add("Per risolvere questo problema consultare il manuale: andare nella sezione 'Prerequisiti installazione' e 'Risoluzione dei problemi' ")
                 arrayDotNetVersion.Add(" ")
-                a = String.Join(Environment.NewLine, arrayDotNetVersion.ToArray())
+                versioniDotNet = String.Join(Environment.NewLine, arrayDotNetVersion.ToArray())
             Catch exVersioneFramework As Exception
                 MsgBox("Errore nella ricerca del .NET Framework" & vbCrLf & "Eccezione:" & exVersioneFramework.Message)
             End Try
@@ -48,18 +48,14 @@ Namespace My
                 Me.MainForm = My.Forms.FtpSettingsForm
             Catch exForm As Exception
                 'Se non trova il framework giusto mostro il problema
-                MsgBox("Errore fatale nell'esecuzione del programma config_fe_pdv: " & vbCrLf & a & vbCrLf & "Eccezione:" & exForm.Message)
+                MsgBox("Errore fatale nell'esecuzione del programma config_fe_pdv: " & vbCrLf & versioniDotNet & vbCrLf & "Eccezione:" & exForm.Message)
                 'Senza form principale il programma termina qui
                 Environment.Exit(1)
             End Try
         End Sub
         
         Public Function GetLineNumber(ByVal ex As Exception) As [Object]
-            Dim trace As New StackTrace(True)
-
-            trace = New StackTrace(ex, True)
-
-            Dim line As String = "Line: " + trace.GetFrame(0).GetFileLineNumber().ToString()
+            Dim trace As New StackTrace(ex, True)
 
             Return trace.GetFrame(0).GetFileLineNumber().ToString()
         End Function
